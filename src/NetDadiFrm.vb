@@ -5,7 +5,7 @@ Public Class NetDadiFrm
     Private WithEvents PrvSocketServer As ClsSocketServer
 
     ' Legge il log dal file
-    Friend Shared Sub LoadDatFile()
+    Friend Shared Function LoadDatFile() As String
         Dim StVal As String = ""
         Dim NomeBan As String = MdlFile.AppPath() & "Log.dat"
         Dim RecBan As Byte
@@ -20,7 +20,8 @@ Public Class NetDadiFrm
 
         ' The key must match the one used in FormClosing, or the saved log cannot be read back.
         Call ScrambleUifMdl.DeScrambleUIF(StVal, "SCRAMBLE_KEY_PLACEHOLDER")
-    End Sub
+        LoadDatFile = StVal
+    End Function
 
     Private Sub NetDadiFrm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Logged before TxtLog.Text is read so the end marker is included in the saved file.
@@ -59,7 +60,7 @@ Public Class NetDadiFrm
     Private Sub NetDadiFrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Text = Text & " " & MdlUtilGUI.AppVersion()
 
-        TxtLog.Text = ""
+        TxtLog.Text = LoadDatFile()
         AddToLog(Text & ", Init...")
 
         AddToLog("Init Random Generator")
@@ -75,11 +76,11 @@ Public Class NetDadiFrm
     End Sub
 
     Friend Sub AddToLog(ByVal St As String)
-        ' Socket server events can arrive off the UI thread; Invoke marshals the call and waits
-        ' until the line is appended.
+        ' Socket server events can arrive off the UI thread; BeginInvoke marshals the call without
+        ' waiting for the line to be appended, so a UI thread busy waiting on the server cannot hang.
         If TxtLog.InvokeRequired Then
             Dim d As New AddToLogCallback(AddressOf AddToLog)
-            Me.Invoke(d, New Object() {St})
+            Me.BeginInvoke(d, New Object() {St})
         Else
             TxtLog.Text = TxtLog.Text & Now() & " - " & St & vbCrLf
             TxtLog.SelectionStart = TxtLog.TextLength

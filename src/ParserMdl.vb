@@ -17,7 +17,8 @@ Module ParserMdl
         Dim ClOperazioni As Collection
         Dim ClOperazioniTmp As Collection
 
-        Do While Left(Espressione, 1) = "(" And Right(Espressione, 1) = ")"
+        'solo se la ")" finale chiude la "(" iniziale: dentro non ci sono ")" a livello 0
+        Do While Left(Espressione, 1) = "(" And Right(Espressione, 1) = ")" AndAlso Not RicercaOperatore(Mid(Espressione, 2, Espressione.Length - 2), ")", 0, "")
             Espressione = Mid(Espressione, 2, Espressione.Length - 2)    'converto (espressione) in espressione
         Loop
 
@@ -54,12 +55,15 @@ Module ParserMdl
 
         LgPerentesi = 0
         ContOp = 1
+        'l'operatore cercato non è stato trovato
+        RicercaOperatore = False
         While Not Espressione = ""
             If LgPerentesi = 0 And Left(Espressione, TipoOperatore.Length) = TipoOperatore Then
                 PosOperatore = ContOp
                 StOperatore = TipoOperatore
                 RicercaOperatore = True 'l'operatore cercato è stato trovato
-                Exit Function
+                If TipoOperatore <> "-" And TipoOperatore <> "/" Then Exit Function
+                '- e / si raggruppano da sinistra: cerca l'ultimo
             End If
             StChr = Left(Espressione, 1)
             If StChr = "(" Then LgPerentesi = LgPerentesi + 1
@@ -67,8 +71,6 @@ Module ParserMdl
             Espressione = Mid(Espressione, 2)
             ContOp = ContOp + 1
         End While
-        'l'operatore cercato non è stato trovato
-        RicercaOperatore = False
     End Function
 
     Friend Function CalcolaEspressione(ByVal ClOperazioni As Collection) As String
