@@ -28,10 +28,12 @@ Class ClsSocketServer
         End Try
         PrvSocketAsyncEventArgs = New SocketAsyncEventArgs
         Try
-            Return PrvServer.AcceptAsync(PrvSocketAsyncEventArgs)
+            'se un client è già in attesa l'accettazione finisce subito e Completed non viene chiamato
+            If Not PrvServer.AcceptAsync(PrvSocketAsyncEventArgs) Then Threading.ThreadPool.QueueUserWorkItem(AddressOf PrvAcceptSocket)
         Catch
             Return False
         End Try
+        Return True
     End Function
 
     Private Sub PrvAcceptSocket() Handles PrvSocketAsyncEventArgs.Completed
@@ -39,7 +41,7 @@ Class ClsSocketServer
         Dim PrvRemoteSocket As Sockets.Socket
 
         PrvSocketAsyncEventArgs = New SocketAsyncEventArgs
-        PrvServer.AcceptAsync(PrvSocketAsyncEventArgs)
+        If Not PrvServer.AcceptAsync(PrvSocketAsyncEventArgs) Then Threading.ThreadPool.QueueUserWorkItem(AddressOf PrvAcceptSocket)
         PrvRemoteSocket = PrvSocketAsyncEventArgsTmp.AcceptSocket
         ServerLoop(PrvRemoteSocket)
     End Sub
@@ -67,14 +69,20 @@ Class ClsSocketServer
             'Esegue la valutazione
             StRis = Valuta(StParm)
 
-            'Chiama l'evento per comunicare il risultato all'utente
-            RaiseEvent RicevutaValidazione(StParm & " = " & StRis, PrvRemoteSocket.RemoteEndPoint.ToString)
+            'il client può essersi già disconnesso
+            Try
+                'Chiama l'evento per comunicare il risultato all'utente
+                RaiseEvent RicevutaValidazione(StParm & " = " & StRis, PrvRemoteSocket.RemoteEndPoint.ToString)
 
-            'Invia UIF
-            ScrambleUifMdl.ScrambleUIF(StRis, "CHANGE_ME_SCRAMBLE_KEY")
-            ByteDaRitornare = String2ByteArray(StRis)
-            PrvRemoteSocket.Send(ByteDaRitornare, ByteDaRitornare.Length, Sockets.SocketFlags.None)
+                'Invia UIF
+                ScrambleUifMdl.ScrambleUIF(StRis, "CHANGE_ME_SCRAMBLE_KEY")
+                ByteDaRitornare = String2ByteArray(StRis)
+                PrvRemoteSocket.Send(ByteDaRitornare, ByteDaRitornare.Length, Sockets.SocketFlags.None)
+            Catch
+                Exit Do
+            End Try
         Loop
+        PrvRemoteSocket.Close()
     End Sub
 #End Region
 End Class

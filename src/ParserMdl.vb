@@ -227,7 +227,7 @@ Module ParserMdl
                 '- crea la collezione mescolata
                 ClElementi = New Collection
                 Do Until ClOrdinata.Count = 0
-                    PosMescolata = CInt(Rnd() * (ClOrdinata.Count - 1)) + 1
+                    PosMescolata = CInt(Int(Rnd() * ClOrdinata.Count)) + 1
                     ClElementi.Add(ClOrdinata.Item(PosMescolata))
                     ClOrdinata.Remove(PosMescolata)
                 Loop

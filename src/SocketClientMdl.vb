@@ -5,11 +5,13 @@ Module SocketClientMdl
 
 #Region "Richiesta connessione al server"
     Friend Function ConnectToServer() As Boolean
+        If PrvClient IsNot Nothing Then PrvClient.Close()
         PrvClient = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, System.Net.Sockets.SocketType.Stream, System.Net.Sockets.ProtocolType.Tcp)
 
         Try
             PrvClient.Connect("localhost", 9733)
         Catch
+            PrvClient.Close()
             Return False
         End Try
         Return True

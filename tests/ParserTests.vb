@@ -27,6 +27,8 @@ Public Class ParserTests
     Public Sub Seq_da_una_permutazione()
         Dim Numeri As Integer() = ParserMdl.Valuta("seq(8)").Trim("["c, "]"c).Split(","c).Select(Function(N) CInt(N)).ToArray()
         Assert.Equal(Enumerable.Range(1, 8), Numeri.OrderBy(Function(N) N))
+        'ogni posto ugualmente probabile: 1 viene primo un terzo delle volte in seq(3)
+        Assert.InRange(Enumerable.Range(1, 3000).Count(Function(I) ParserMdl.Valuta("seq(3)").StartsWith("[1,")), 850, 1150)
     End Sub
 
     <Fact>
