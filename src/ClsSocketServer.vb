@@ -5,7 +5,7 @@ Class ClsSocketServer
 #Region "Definizione delle variabili"
     Private WithEvents PrvServer As Socket = Nothing
     Private WithEvents PrvSocketAsyncEventArgs As SocketAsyncEventArgs
-    Friend Event RicevutaValidazione(ByVal StEspressione As String, ByVal IpRemoto As String)
+    Friend Event RicevutaValutazione(ByVal StEspressione As String, ByVal IpRemoto As String)
     Private PrvForm As System.Windows.Forms.Form
 #End Region
 
@@ -72,7 +72,7 @@ Class ClsSocketServer
             'il client può essersi già disconnesso
             Try
                 'Chiama l'evento per comunicare il risultato all'utente
-                RaiseEvent RicevutaValidazione(StParm & " = " & StRis, PrvRemoteSocket.RemoteEndPoint.ToString)
+                RaiseEvent RicevutaValutazione(StParm & " = " & StRis, PrvRemoteSocket.RemoteEndPoint.ToString)
 
                 'Invia UIF
                 ScrambleUifMdl.ScrambleUIF(StRis, "CHANGE_ME_SCRAMBLE_KEY")

@@ -135,7 +135,7 @@ Public Class NetDadiFrm
         End If
     End Sub
 
-    Private Sub SocketServer(ByVal StRichiesta As String, ByVal IpRemoto As String) Handles PrvSocketServer.RicevutaValidazione
+    Private Sub PrvSocketServer_RicevutaValutazione(ByVal StRichiesta As String, ByVal IpRemoto As String) Handles PrvSocketServer.RicevutaValutazione
         AddToLog("Richiesta da " & IpRemoto & ": " & StRichiesta)
     End Sub
 

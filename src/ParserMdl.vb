@@ -49,16 +49,16 @@ Module ParserMdl
                                      ByVal TipoOperatore As String, _
                                      ByRef PosOperatore As Integer, _
                                      ByRef StOperatore As String) As Boolean
-        Dim LgPerentesi As Long
+        Dim LgParentesi As Long
         Dim ContOp As Integer
         Dim StChr As String
 
-        LgPerentesi = 0
+        LgParentesi = 0
         ContOp = 1
         'l'operatore cercato non è stato trovato
         RicercaOperatore = False
         While Not Espressione = ""
-            If LgPerentesi = 0 And Left(Espressione, TipoOperatore.Length) = TipoOperatore Then
+            If LgParentesi = 0 And Left(Espressione, TipoOperatore.Length) = TipoOperatore Then
                 PosOperatore = ContOp
                 StOperatore = TipoOperatore
                 RicercaOperatore = True 'l'operatore cercato è stato trovato
@@ -66,8 +66,8 @@ Module ParserMdl
                 '- e / si raggruppano da sinistra: cerca l'ultimo
             End If
             StChr = Left(Espressione, 1)
-            If StChr = "(" Then LgPerentesi = LgPerentesi + 1
-            If StChr = ")" Then LgPerentesi = LgPerentesi - 1
+            If StChr = "(" Then LgParentesi = LgParentesi + 1
+            If StChr = ")" Then LgParentesi = LgParentesi - 1
             Espressione = Mid(Espressione, 2)
             ContOp = ContOp + 1
         End While
