@@ -100,7 +100,6 @@ Module ParserMdl
         Dim StV1 As String = ""
         Dim StV2 As String = ""
         Dim StRis As String
-        Dim StRisTmp As String
         Dim StOperatore As String
         Dim ContRisultati As Integer
         Dim TotaleRisultati As Integer
@@ -132,8 +131,7 @@ Module ParserMdl
                 StRisultati = ""
                 StRis = ""
                 For ContRisultati = 1 To Val(StV2)
-                    StRisTmp = Valuta(StV1)
-                    StRis = StRis & StRisTmp
+                    StRis = StRis & Valuta(StV1)
                     If ContRisultati < CInt(Val(StV2)) Then StRis = StRis & ", "
                 Next
                 StRis = "[" & StRis & "]"

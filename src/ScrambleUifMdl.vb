@@ -9,11 +9,11 @@ Module ScrambleUifMdl
         LgPwd = Len(Password)
         If StData = "" Then Exit Sub
         Pos1 = 1
-        Chr1 = Asc(Mid(StData, Pos1, 1)) Xor Asc(Mid(Password, ((Pos1) Mod LgPwd) + 1, 1))
+        Chr1 = Asc(Mid(StData, Pos1, 1)) Xor Asc(Mid(Password, (Pos1 Mod LgPwd) + 1, 1))
         ByteScrambled = Chr(Chr1)
         Pos1 = Pos1 + 1
         Do While Pos1 <= Len(StData)
-            Chr1 = Chr1 Xor Asc(Mid(StData, Pos1, 1)) Xor Asc(Mid(Password, ((Pos1) Mod LgPwd) + 1, 1))
+            Chr1 = Chr1 Xor Asc(Mid(StData, Pos1, 1)) Xor Asc(Mid(Password, (Pos1 Mod LgPwd) + 1, 1))
             ByteScrambled = ByteScrambled & Chr(Chr1)
             Pos1 = Pos1 + 1
         Loop

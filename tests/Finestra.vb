@@ -35,8 +35,8 @@ Public Class FinestraFixture
     ' Il programma chiude la connessione di Connetti solo uscendo; il processo qui è quello dei test,
     ' che sotto Mono non finisce finché il server aspetta su quella connessione
     Public Sub Dispose() Implements IDisposable.Dispose
-        Dim Client As Object = GetType(SocketClientMdl).GetField("PrvClient", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-        If Client IsNot Nothing Then CType(Client, Net.Sockets.Socket).Close()
+        Dim Client As Net.Sockets.Socket = GetType(SocketClientMdl).GetField("PrvClient", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        If Client IsNot Nothing Then Client.Close()
     End Sub
 
     ' Esegue sul thread della finestra, dove NetDadiFrm è la finestra mostrata
@@ -59,7 +59,7 @@ Module Tasti
 
     Friend Function Scrivi(ByVal Form As NetDadiFrm, ByVal Espressione As String) As String
         Form.TxtEspressione.Text = Espressione
-        Premi(Form.TxtEspressione, WM_CHAR, 13)
+        Premi(Form.TxtEspressione, WM_CHAR, Keys.Return)
         Return Form.TxtBigResult.Text
     End Function
 
